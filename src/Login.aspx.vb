@@ -8,7 +8,7 @@ Public Class _Login
 
     Protected Sub cmdLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogin.Click
 
-        Dim MyDataRow As DataRow = MySqlHelper.ExecuteDataRow(ConfigurationManager.ConnectionStrings("MySqlCon").ConnectionString, "select UserCode, UserName, UserType from usermast where UserCode = @code and UserPass = @pass", New MySqlParameter("@code", TextBox1.Text), New MySqlParameter("@pass", TextBox2.Text))
+        Dim MyDataRow As DataRow = MySqlHelper.ExecuteDataRow(myDataClass.ConStr, "select UserCode, UserName, UserType from usermast where UserCode = @code and UserPass = @pass", New MySqlParameter("@code", TextBox1.Text), New MySqlParameter("@pass", TextBox2.Text))
         If (MyDataRow Is Nothing Or TextBox2.Text = "") Then
             lblMsg.Text = "Wrong User Code or Password"
             Return

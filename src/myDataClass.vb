@@ -1,6 +1,6 @@
 Public Class myDataClass
 
-    Dim ConStr As String = ConfigurationManager.ConnectionStrings("MySqlCon").ConnectionString
+    Public Shared ConStr As String = ConfigurationManager.ConnectionStrings("MySqlCon").ConnectionString
 
     Public Function DynamicMenuList(ByVal mLogin As Object) As String
         If (mLogin = True) Then Return "<a href=""changepwd.aspx"">Change Password</a>"
