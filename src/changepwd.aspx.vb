@@ -51,7 +51,7 @@ Public Class _changepwd
         Try
 
             lblMsg.Text = ""
-            If (UpdateStatus()) Then
+            If (Page.IsValid AndAlso UpdateStatus()) Then
                 If (TextBox1.Text = "") Then Return
                 MySqlInf = "Update usermast set UserPass = '" & EscapeSql(TextBox4.Text) & "' where UserCode = '" & EscapeSql(TextBox1.Text) & "'"
                 mErrorNo = objDataClass.Data_Process(MySqlInf)
@@ -98,6 +98,7 @@ Public Class _changepwd
             UpdateStatus = True
         Catch
             UpdateStatus = False
+            Throw
         End Try
 
     End Function
